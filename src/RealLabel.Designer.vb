@@ -1,0 +1,34 @@
+Partial Class RealLabel
+    Inherits System.Windows.Forms.UserControl
+
+    'UserControl overrides dispose to clean up the component list.
+    <System.Diagnostics.DebuggerNonUserCode()> _
+    Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+        If disposing AndAlso components IsNot Nothing Then
+            components.Dispose()
+        End If
+        If license IsNot Nothing Then
+            license.Dispose()
+            license = Nothing
+        End If
+        MyBase.Dispose(disposing)
+    End Sub
+
+    Private license As System.ComponentModel.License = Nothing
+
+    'Required by the Windows Form Designer
+    Private components As System.ComponentModel.IContainer
+
+    'NOTE: The following procedure is required by the Windows Form Designer
+    'It can be modified using the Windows Form Designer.  
+    'Do not modify it using the code editor.
+    <System.Diagnostics.DebuggerStepThrough()> _
+    Private Sub InitializeComponent()
+        '
+        'RealLabel
+        '
+        Me.Name = "RealLabel"
+
+    End Sub
+
+End Class
