@@ -124,10 +124,19 @@ Public Class RealLabel
         MyBase.New()
         InitializeComponent()
 
+        ' Creating the handle reads Text for the window caption, so the text starts as the one
+        ' space the Text setter gives an empty text.
+        sText = " "
         g = Me.CreateGraphics
-        ' This setter calls RenderLabel, which measures text with g, so g must be created first.
-        ' Later setters in this constructor also re-render while other fields are still at their
-        ' starting values.
+        ' Every setter below calls RenderLabel, which measures text with g and may paint at once,
+        ' so g and the gradient arrays are in place before the first of them. Later setters still
+        ' re-render while other fields are at their starting values.
+        grClr = New Color() {SystemColors.Control, SystemColors.Control}
+        grPos = New Single() {0, 1}
+        txtgrClr = New Color() {Color.Black, Color.Black}
+        txtgrPos = New Single() {0, 1}
+        glassClr = New Color() {Color.White, Color.White}
+        glassPos = New Single() {0, 1}
         Font = New Font("Arial", 10, FontStyle.Regular, GraphicsUnit.Point)
         backClr = SystemColors.Control
         useGrad = False
@@ -141,13 +150,7 @@ Public Class RealLabel
 
         txtRect.X = 1
         txtRect.Y = 1
-        grClr = New Color() {SystemColors.Control, SystemColors.Control}
         ShowGradient = True
-        grPos = New Single() {0, 1}
-        txtgrClr = New Color() {Color.Black, Color.Black}
-        txtgrPos = New Single() {0, 1}
-        glassClr = New Color() {Color.White, Color.White}
-        glassPos = New Single() {0, 1}
         bGlass = False
         heightGlass = -1
         iExtrude = -1
