@@ -6,7 +6,15 @@ Friend Class MenuCustomizer
     Inherits ControlDesigner
     Dim m_Verbs As DesignerVerbCollection
 
+    ''' <summary>
+    ''' Tells whether the RealLabel being designed is registered, as its GotLicense property says.
+    ''' </summary>
     Private Sub OnFirstItemSelected(ByVal sender As Object, ByVal args As EventArgs)
+        If DirectCast(Component, RealLabel).GotLicense Then
+            MsgBox("This component is registered.", MsgBoxStyle.OkOnly, "Solo Components")
+        Else
+            MsgBox("This component is not registered.", MsgBoxStyle.OkOnly, "Solo Components")
+        End If
     End Sub
 
     ''' <summary>
