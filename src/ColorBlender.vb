@@ -332,6 +332,7 @@ Friend Class ColorBlender : Inherits UserControl
                     Dim l As Integer = CInt(colPosition(i) * (w * 100))
                     If l = Sel(SelMe).XPos Then
                         colPosition(i) = newX / 100 / w
+                        Sel(SelMe).Position = colPosition(i)
                         Exit For
                     End If
                 Next

@@ -30,7 +30,7 @@ Public Class EditorTests
 
     <Fact>
     Sub StopsDragOnTheBarAndGoWhenDraggedBelowIt()
-        Dim label As New RealLabel With {.GradColors = {Color.Red, Color.Lime, Color.Blue}, .GradPos = "0,0.5,1"}
+        Dim label As New RealLabel With {.GradColors = {Color.Red, Color.Lime, Color.Yellow, Color.Blue}, .GradPos = "0,0.25,0.75,1"}
         Dim positions As New List(Of String)
         Dim host As New EditorHost(label, "BackGroundGradient",
             Sub(c)
@@ -39,17 +39,20 @@ Public Class EditorTests
                 EditorHost.Mouse(blender.pnlSel, "OnMouseMove", 60, 5)
                 positions.Add(blender.BlendPosition)
                 EditorHost.Mouse(blender.pnlSel, "OnMouseUp", 60, 5)
-                Press(blender, 98, 5)
-                EditorHost.Mouse(blender.pnlSel, "OnMouseMove", 50, 5)
+                Press(blender, 49, 5)
+                EditorHost.Mouse(blender.pnlSel, "OnMouseMove", 30, 5)
                 positions.Add(blender.BlendPosition)
-                EditorHost.Mouse(blender.pnlSel, "OnMouseMove", 50, 30)
+                EditorHost.Mouse(blender.pnlSel, "OnMouseUp", 30, 5)
+                Press(blender, 147, 5)
+                EditorHost.Mouse(blender.pnlSel, "OnMouseMove", 147, 30)
                 positions.Add(blender.BlendPosition)
                 blender.bCancel.PerformClick()
             End Sub)
         host.Edit()
-        Assert.Equal({"0,0.5,1", "0," & Convert.ToString(47 / 194.0F) & ",1", "0,1"}, positions)
-        Assert.Equal("0,1", label.GradPos)
-        Assert.Equal(Gradient({Color.Red, Color.Blue}), Gradient(label.GradColors))
+        Dim dragged = Convert.ToString(27 / 194.0F)
+        Assert.Equal({"0,0.25,0.75,1", "0," & dragged & ",0.75,1", "0," & dragged & ",1"}, positions)
+        Assert.Equal("0," & dragged & ",1", label.GradPos)
+        Assert.Equal(Gradient({Color.Red, Color.Lime, Color.Blue}), Gradient(label.GradColors))
     End Sub
 
     <Fact>
@@ -73,11 +76,14 @@ Public Class EditorTests
     End Sub
 
     <Fact>
-    Sub HelpButtonAnswers()
+    Sub ButtonsShowTheirImagesAndHelpAnswers()
         Dim answer As String = Nothing
         Dim host As New EditorHost(New RealLabel, "TextColor",
             Sub(c)
                 Dim blender = DirectCast(c, ColorBlender)
+                ' The help, OK and Cancel buttons have no text: their images tell them apart.
+                Dim looks = {blender.pb.Image, blender.bSave.Image, blender.bCancel.Image}.Select(Function(i) DirectCast(i, Bitmap).GetPixel(8, 8))
+                Assert.Equal(3, looks.Distinct().Count())
                 answer = EditorHost.AnswerMessageBox(Sub() EditorHost.Raise(blender.pb, "OnClick", EventArgs.Empty))
                 blender.bSave.PerformClick()
             End Sub)
