@@ -144,7 +144,7 @@ Public Class RealLabelTests
         label.CornerCurveType = RealLabel.CornerCurveMode.TopLeft
         Assert.Equal(0, Pixel(label, 0, 0))
         Assert.Equal(Color.White.ToArgb, Pixel(label, 30, 15))
-        Assert.NotEqual(0, Pixel(label, 59 - 1, 0))
+        Assert.NotEqual(0, Pixel(label, 58, 0))
         label.CornerCurveType = RealLabel.CornerCurveMode.All
         Assert.Equal(0, Pixel(label, 59, 29))
     End Sub
