@@ -4,13 +4,13 @@ Public Class RealLabelTests
     ''' <summary>
     ''' A label that exports lossless images, so a test can read back the pixels it painted.
     ''' </summary>
-    Friend Shared Function NewLabel(ByVal width As Integer, ByVal height As Integer) As RealLabel
+    Private Shared Function NewLabel(ByVal width As Integer, ByVal height As Integer) As RealLabel
         Dim label As New RealLabel With {.AutoSizeControl = False, .Text = "", .ShowGradient = False, .ExportImageFormat = ImageFormat.Png}
         label.Size = New Size(width, height)
         Return label
     End Function
 
-    Friend Shared Function Pixel(ByVal label As RealLabel, ByVal x As Integer, ByVal y As Integer) As Integer
+    Private Shared Function Pixel(ByVal label As RealLabel, ByVal x As Integer, ByVal y As Integer) As Integer
         Return DirectCast(label.ConvertToImage(), Bitmap).GetPixel(x, y).ToArgb()
     End Function
 
@@ -25,27 +25,25 @@ Public Class RealLabelTests
     End Sub
 
     ''' <summary>
-    ''' The smallest rectangle that holds every painted pixel.
+    ''' The smallest rectangle that holds every exported pixel that passes test; empty when none does.
     ''' </summary>
-    Private Shared Function Inked(ByVal label As RealLabel) As Rectangle
+    Private Shared Function Painted(ByVal label As RealLabel, ByVal test As Func(Of Color, Boolean)) As Rectangle
         Dim img = DirectCast(label.ConvertToImage(), Bitmap)
         Dim r = Rectangle.Empty
         For x = 0 To img.Width - 1
             For y = 0 To img.Height - 1
-                If img.GetPixel(x, y).A > 0 Then r = If(r.IsEmpty, New Rectangle(x, y, 1, 1), Rectangle.Union(r, New Rectangle(x, y, 1, 1)))
+                If test(img.GetPixel(x, y)) Then r = If(r.IsEmpty, New Rectangle(x, y, 1, 1), Rectangle.Union(r, New Rectangle(x, y, 1, 1)))
             Next
         Next
         Return r
     End Function
 
+    Private Shared Function Inked(ByVal label As RealLabel) As Rectangle
+        Return Painted(label, Function(c) c.A > 0)
+    End Function
+
     Private Shared Function HasPixel(ByVal label As RealLabel, ByVal test As Func(Of Color, Boolean)) As Boolean
-        Dim img = DirectCast(label.ConvertToImage(), Bitmap)
-        For x = 0 To img.Width - 1
-            For y = 0 To img.Height - 1
-                If test(img.GetPixel(x, y)) Then Return True
-            Next
-        Next
-        Return False
+        Return Not Painted(label, test).IsEmpty
     End Function
 
     <Fact>
