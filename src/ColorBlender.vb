@@ -51,14 +51,14 @@ Friend Class ColorBlender : Inherits UserControl
     End Property
 
     ''' <summary>
-    ''' Positions as comma-separated text. For example, {0, 0.5, 1} reads as "0,0.5,1", and the
-    ''' setter parses each part with Convert.ToSingle.
+    ''' Positions as comma-separated text with a point for decimals in every culture. For example,
+    ''' {0, 0.5, 1} reads as "0,0.5,1", and the setter parses each part with Convert.ToSingle.
     ''' </summary>
     Public Property BlendPosition() As String
         Get
             Dim s As String = String.Empty
             For i As Integer = 0 To colPosition.Length - 1
-                s &= Convert.ToString(colPosition(i)) & ","
+                s &= Convert.ToString(colPosition(i), Globalization.CultureInfo.InvariantCulture) & ","
             Next
             Return s.Substring(0, s.Length - 1)
         End Get
@@ -66,7 +66,7 @@ Friend Class ColorBlender : Inherits UserControl
             Dim ss() As String = value.Split(","c)
             ReDim colPosition(ss.Length - 1)
             For i As Integer = 0 To ss.Length - 1
-                colPosition(i) = Convert.ToSingle(ss(i))
+                colPosition(i) = Convert.ToSingle(ss(i), Globalization.CultureInfo.InvariantCulture)
             Next
         End Set
     End Property

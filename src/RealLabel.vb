@@ -954,7 +954,7 @@ Public Class RealLabel
         Get
             Dim sPos As String = String.Empty
             For i As Integer = 0 To glassPos.Length - 1
-                sPos &= Convert.ToString(glassPos(i)) & ","
+                sPos &= Convert.ToString(glassPos(i), Globalization.CultureInfo.InvariantCulture) & ","
             Next
             Return Mid(sPos, 1, sPos.Length - 1)
         End Get
@@ -966,7 +966,7 @@ Public Class RealLabel
 
             ReDim glassPos(sPos.Length - 1)
             For i As Integer = 0 To sPos.Length - 1
-                glassPos(i) = Convert.ToSingle(sPos(i))
+                glassPos(i) = Convert.ToSingle(sPos(i), Globalization.CultureInfo.InvariantCulture)
             Next
 
 
@@ -1011,7 +1011,7 @@ Public Class RealLabel
         Get
             Dim sPos As String = String.Empty
             For i As Integer = 0 To grPos.Length - 1
-                sPos &= Convert.ToString(grPos(i)) & ","
+                sPos &= Convert.ToString(grPos(i), Globalization.CultureInfo.InvariantCulture) & ","
             Next
             Return Mid(sPos, 1, sPos.Length - 1)
         End Get
@@ -1024,7 +1024,7 @@ Public Class RealLabel
 
             ReDim grPos(sPos.Length - 1)
             For i As Integer = 0 To sPos.Length - 1
-                grPos(i) = Convert.ToSingle(sPos(i))
+                grPos(i) = Convert.ToSingle(sPos(i), Globalization.CultureInfo.InvariantCulture)
             Next
 
 
@@ -1215,7 +1215,7 @@ Public Class RealLabel
         Get
             Dim sPos As String = String.Empty
             For i As Integer = 0 To txtgrPos.Length - 1
-                sPos &= Convert.ToString(txtgrPos(i)) & ","
+                sPos &= Convert.ToString(txtgrPos(i), Globalization.CultureInfo.InvariantCulture) & ","
             Next
             Return Mid(sPos, 1, sPos.Length - 1)
         End Get
@@ -1227,7 +1227,7 @@ Public Class RealLabel
 
             ReDim txtgrPos(sPos.Length - 1)
             For i As Integer = 0 To sPos.Length - 1
-                txtgrPos(i) = Convert.ToSingle(sPos(i))
+                txtgrPos(i) = Convert.ToSingle(sPos(i), Globalization.CultureInfo.InvariantCulture)
             Next
 
 

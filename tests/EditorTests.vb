@@ -21,9 +21,18 @@ Public Class EditorTests
                 EditorHost.Mouse(blender.pnlSel, "OnMouseUp", 97, 5)
                 blender.bSave.PerformClick()
             End Sub)
-        Dim value = host.Edit()
+        ' The positions keep their point under a culture whose decimal separator is a comma.
+        Dim culture = CultureInfo.CurrentCulture
+        CultureInfo.CurrentCulture = New CultureInfo("de-DE")
+        Dim value As Object, positions As String
+        Try
+            value = host.Edit()
+            positions = label.GradPos
+        Finally
+            CultureInfo.CurrentCulture = culture
+        End Try
         Assert.True(host.Closed)
-        Assert.Equal("0,0.5,1", label.GradPos)
+        Assert.Equal("0,0.5,1", positions)
         Assert.Equal(Gradient({Color.Red, Color.Gray, Color.Blue}), Gradient(label.GradColors))
         Assert.Same(label.GradColors, value)
     End Sub
