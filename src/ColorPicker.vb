@@ -57,7 +57,8 @@ Friend Class ColorPicker
     Private Sub pnlA_MouseUp(sender As System.Object, e As System.Windows.Forms.MouseEventArgs) Handles pnlA.MouseUp
         ' The value comes from bm, a hidden copy of the red-to-white gradient, not from this bar.
         ' Its G and B both rise from 0 at the left to 255 at the right, so 255 minus either gives
-        ' 255 at the left edge.
+        ' 255 at the left edge. A release outside the bar picks nothing.
+        If Not Rect.Contains(e.Location) Then Exit Sub
         Dim c As Integer = 255 - bm.GetPixel(e.X, e.Y).G
         ' Snap readings near the ends so 0 and 255 can be reached; 252 becomes 255 and 3 becomes
         ' 0.
@@ -74,9 +75,11 @@ Friend Class ColorPicker
         b = New LinearGradientBrush(Rect, Color.FromArgb(200, 0, 0, 0), Color.FromArgb(0, 0, 0, 0), 0.0F)
 
         e.Graphics.FillRectangle(b, Rect)
+        b.Dispose()
     End Sub
 
     Private Sub pnlBlue_MouseUp(sender As System.Object, e As System.Windows.Forms.MouseEventArgs) Handles pnlBlue.MouseUp
+        If Not Rect.Contains(e.Location) Then Exit Sub
         Dim c As Integer = 255 - bm.GetPixel(e.X, e.Y).G
         If c > 250 Then c = 255
         If c < 5 Then c = 0
@@ -91,9 +94,11 @@ Friend Class ColorPicker
         b = New LinearGradientBrush(Rect, Color.Blue, Color.White, 0.0F)
 
         e.Graphics.FillRectangle(b, Rect)
+        b.Dispose()
     End Sub
 
     Private Sub pnlGreen_MouseUp(sender As System.Object, e As System.Windows.Forms.MouseEventArgs) Handles pnlGreen.MouseUp
+        If Not Rect.Contains(e.Location) Then Exit Sub
         Dim c As Integer = 255 - bm.GetPixel(e.X, e.Y).B
         If c > 250 Then c = 255
         If c < 5 Then c = 0
@@ -108,9 +113,11 @@ Friend Class ColorPicker
         b = New LinearGradientBrush(Rect, Color.Green, Color.White, 0.0F)
 
         e.Graphics.FillRectangle(b, Rect)
+        b.Dispose()
     End Sub
 
     Private Sub pnlRed_MouseUp(sender As System.Object, e As System.Windows.Forms.MouseEventArgs) Handles pnlRed.MouseUp
+        If Not Rect.Contains(e.Location) Then Exit Sub
         Dim c As Integer = 255 - bm.GetPixel(e.X, e.Y).B
         If c > 250 Then c = 255
         If c < 5 Then c = 0
@@ -147,12 +154,13 @@ Friend Class ColorPicker
         ' before either button.
         par = Parent
         Rect = New Rectangle(0, 0, pnlRed.Width, pnlRed.Height)
-        ' Every bar is 204x12 like pnlRed, so this one bitmap serves all four MouseUp handlers. A
-        ' larger bar would pass GetPixel points outside it.
+        ' Every bar is 204x12 like pnlRed, so this one bitmap and Rect serve all four MouseUp
+        ' handlers.
         bm = New Bitmap(pnlRed.Width, pnlRed.Height)
         Dim off As Graphics = Graphics.FromImage(bm)
         b = New LinearGradientBrush(Rect, Color.Red, Color.White, 0.0F)
         off.FillRectangle(b, Rect)
+        off.Dispose() : b.Dispose()
 
         pnlSys.Hide()
         pnlClr.Show()
@@ -175,12 +183,12 @@ Friend Class ColorPicker
     End Sub
 
     Public Sub UpdateColor()
-        ' The leading "0" turns an empty box into 0, and "0255" still parses as 255. Letters throw
-        ' a FormatException, and a value above 255 makes FromArgb throw.
-        Dim A As Integer = Convert.ToInt32("0" & txtA.Text)
-        Dim R As Integer = Convert.ToInt32("0" & txtR.Text)
-        Dim G As Integer = Convert.ToInt32("0" & txtG.Text)
-        Dim Blue As Integer = Convert.ToInt32("0" & txtB.Text)
+        ' The leading "0" turns an empty box into 0, and "0255" still reads as 255. Val stops at
+        ' the first letter, and a value above 255 counts as 255.
+        Dim A As Integer = Math.Min(255, Val("0" & txtA.Text))
+        Dim R As Integer = Math.Min(255, Val("0" & txtR.Text))
+        Dim G As Integer = Math.Min(255, Val("0" & txtG.Text))
+        Dim Blue As Integer = Math.Min(255, Val("0" & txtB.Text))
 
         pnlMain.BackColor = Color.FromArgb(A, R, G, Blue)
     End Sub

@@ -134,6 +134,9 @@ Public Class EditorTests
                 EditorHost.Mouse(picker.pnlRed, "OnMouseUp", 0, 5)
                 EditorHost.Mouse(picker.pnlGreen, "OnMouseUp", 203, 5)
                 EditorHost.Mouse(picker.pnlBlue, "OnMouseUp", 0, 5)
+                EditorHost.Mouse(picker.pnlRed, "OnMouseUp", 250, 5)
+                picker.txtG.Text = "x"
+                picker.txtB.Text = "300"
                 picker.txtA.Text = "128"
                 seen.Add(picker.pnlMain.BackColor)
                 picker.bCancel.PerformClick()
