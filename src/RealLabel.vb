@@ -480,9 +480,10 @@ Public Class RealLabel
 
         ' Drawn last so the overlay covers the text. It is not drawn with a Rounded border.
         If Me.bGlass = True And Not Border = BorderType.Rounded Then
-            m.Translate(-alignX, -alignY)
+            ' Appended, so the text's rotation and offset are undone in reverse order.
+            m.Translate(-alignX, -alignY, MatrixOrder.Append)
             pt = New PointF(halfW + shiftH, halfH + shiftV)
-            m.RotateAt(-txtAngle, pt)
+            m.RotateAt(-txtAngle, pt, MatrixOrder.Append)
             g.Transform = m
             DrawGlassEffect(g)
         End If
