@@ -163,8 +163,10 @@ Friend Class ColorBlender : Inherits UserControl
                 ii = ii + 1
             End If
         Next
-        ' Ends the drag so later moves don't act on the shifted indices.
+        ' Ends the drag and forgets the pressed stop, so later moves and colours don't act on the
+        ' shifted indices.
         bMouseDown = False
+        lblCol.Tag = -1
         'REFRESH
         CreateSelectors()
     End Sub
