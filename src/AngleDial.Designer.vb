@@ -5,6 +5,7 @@ Partial Class AngleDial
         If disposing AndAlso components IsNot Nothing Then
             components.Dispose()
         End If
+        If disposing AndAlso p IsNot Nothing Then p.Dispose() : b.Dispose() : sb.Dispose() : pb.Dispose()
         MyBase.Dispose(disposing)
     End Sub
 

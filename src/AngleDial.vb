@@ -73,6 +73,7 @@ Class AngleDial
         g.FillEllipse(pb, Convert.ToInt32(iSize / 2), y, 5, 5)
 
         e.Graphics.DrawImage(gImg, 0, 0)
+        g.Dispose() : gImg.Dispose() : transform.Dispose()
     End Sub
 
     Private Sub pnlDial_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles pnlDial.MouseDown

@@ -8,6 +8,7 @@ Partial Class ColorBlender
         If disposing AndAlso components IsNot Nothing Then
             components.Dispose()
         End If
+        If disposing AndAlso gView IsNot Nothing Then gView.Dispose() : gSel.Dispose()
         MyBase.Dispose(disposing)
     End Sub
 

@@ -190,6 +190,7 @@ Friend Class ColorBlender : Inherits UserControl
         Dim r As New Rectangle(Selt.XPos, 12, 6, 3)
         gSel.FillRectangle(b, r)
         gSel.DrawRectangle(p, r)
+        p.Dispose() : b.Dispose()
     End Sub
 
     ''' <summary>
@@ -261,6 +262,7 @@ Friend Class ColorBlender : Inherits UserControl
         lgBrush.InterpolationColors = lgBend
 
         gView.FillRectangle(lgBrush, r)
+        lgBrush.Dispose()
 
         ' The box ends up ticked exactly when every stop has the same ARGB value.
         Dim bSolid As Boolean = True

@@ -132,6 +132,7 @@ Friend Class ColorPicker
         b = New LinearGradientBrush(Rect, Color.Red, Color.White, 0.0F)
 
         e.Graphics.FillRectangle(b, Rect)
+        b.Dispose()
     End Sub
 
     Public Sub SelectedSysColor(ByVal sColor As Object)

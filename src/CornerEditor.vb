@@ -149,6 +149,7 @@ Friend Class CornerEditor
         ' top-right one.
         gpBorder.CloseFigure()
         g.DrawPath(p, gpBorder)
+        p.Dispose() : gpBorder.Dispose()
     End Sub
 
 End Class

@@ -284,6 +284,7 @@ Public Class RealLabel
         If Not grClr Is Nothing And useGrad = True And grClr.Length = grPos.Length Then
             Cblend.Colors = grClr
             Cblend.Positions = grPos
+            If Not backLB Is Nothing Then backLB.Dispose()
             backLB = New LinearGradientBrush(Me.ClientRectangle, Color.White, Color.Blue, grAngle)
             backLB.InterpolationColors = Cblend
 
@@ -296,6 +297,7 @@ Public Class RealLabel
 
         borderPen.DashStyle = CType(BorderStyle, System.Drawing.Drawing2D.DashStyle)
         g.DrawPath(borderPen, grPath)
+        borderPen.Dispose() : grPath.Dispose()
     End Sub
 
     Private Sub DrawGlassEffect(ByRef g As Graphics)
@@ -324,6 +326,7 @@ Public Class RealLabel
         lgbGlass.InterpolationColors = glassBlend
         'Fill the path (only the region composed by the rectangle and arc will be filled)
         g.FillPath(lgbGlass, grPath)
+        lgbGlass.Dispose() : grPath.Dispose()
     End Sub
 
     Private Function GetImageCodec(ByVal encDescription As ImageFormat) As ImageCodecInfo
@@ -368,9 +371,12 @@ Public Class RealLabel
         ' A new Bitmap of this size is 32-bit ARGB and starts fully transparent, so any area not
         ' painted below lets what lies beneath show through. The Bitmap constructor rejects a zero
         ' width or height. g is replaced here by the bitmap's Graphics, so later RenderLabel calls
-        ' measure text on this bitmap.
+        ' measure text on this bitmap. The previous bitmap and Graphics are released.
+        Dim oldImg As Bitmap = gImg, oldG As Graphics = g
         gImg = New Bitmap(Me.Width, Me.Height)
         g = Graphics.FromImage(gImg)
+        oldG.Dispose()
+        If Not oldImg Is Nothing Then oldImg.Dispose()
 
 
         'Set render quality of the control. We do this before doing anything else as we don't want
@@ -422,6 +428,7 @@ Public Class RealLabel
         ' skipped so the cut corners stay transparent.
         If Not grClr Is Nothing And useGrad = True And Not Border = BorderType.Rounded And grClr.Length = grPos.Length Then
             'Draw background gradient
+            If Not backLB Is Nothing Then backLB.Dispose()
             backLB = New LinearGradientBrush(Me.ClientRectangle, Color.White, Color.Blue, grAngle)
             ' ColorBlend needs as many positions as colours, starting at 0 and ending at 1.
             ' Example: colours Red, White, Blue with positions "0,0.5,1".
@@ -448,6 +455,7 @@ Public Class RealLabel
                 borderPen.DashStyle = CType(BorderStyle, System.Drawing.Drawing2D.DashStyle)
                 borderPen.Width = bdrWidth
                 Me.g.DrawRectangle(borderPen, rc)
+                borderPen.Dispose()
             End If
         End If
 
@@ -471,7 +479,9 @@ Public Class RealLabel
         'speed things up
         Rtext = New Rectangle(txtX, txtY, strSize.Width, strSize.Height)
 
-        ' The two end colours are replaced by InterpolationColors below.
+        ' The two end colours are replaced by InterpolationColors below. The previous brush is
+        ' released.
+        If Not txtLB Is Nothing Then txtLB.Dispose()
         txtLB = New LinearGradientBrush(Rtext, Color.White, Color.Blue, txtgrAngle)
         Cblend.Colors = txtgrClr
         Cblend.Positions = txtgrPos

@@ -1,5 +1,6 @@
 Imports System.ComponentModel
 Imports System.ComponentModel.Design
+Imports System.Globalization
 
 Public Class EditorTests
     Private Shared Sub Press(ByVal blender As ColorBlender, ByVal x As Integer, ByVal y As Integer)
