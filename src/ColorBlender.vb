@@ -81,7 +81,7 @@ Friend Class ColorBlender : Inherits UserControl
         End Set
     End Property
 
-    Dim F As ColorPicker
+    Dim picker As ColorPicker
     Dim gView As Graphics
     Dim gSel As Graphics
 
@@ -228,16 +228,16 @@ Friend Class ColorBlender : Inherits UserControl
         ' Tag stays -1 until a stop is pressed, so nothing opens before then.
         If Not lblCol.Tag < 0 Then
             ' One picker is created and reused, laid over this control at 0,0.
-            If F Is Nothing Then
-                F = New ColorPicker
-                F.Left = 0
-                F.Top = 0
+            If picker Is Nothing Then
+                picker = New ColorPicker
+                picker.Left = 0
+                picker.Top = 0
             End If
-            F.mainClr = lblCol.BackColor
-            F.Setup()
-            Me.Controls.Add(F)
-            F.Show()
-            F.BringToFront()
+            picker.mainClr = lblCol.BackColor
+            picker.Setup()
+            Me.Controls.Add(picker)
+            picker.Show()
+            picker.BringToFront()
         End If
     End Sub
 
@@ -253,13 +253,13 @@ Friend Class ColorBlender : Inherits UserControl
 
         Dim lgBrush As New Drawing2D.LinearGradientBrush(r, Color.White, Color.White, 0.0F)
 
-        Dim lgBend As New Drawing2D.ColorBlend()
+        Dim lgBlend As New Drawing2D.ColorBlend()
         ' ColorBlend needs Colors and Positions of equal length, starting at 0 and ending at 1.
         ' Otherwise setting InterpolationColors throws.
-        lgBend.Colors = colBlend
-        lgBend.Positions = colPosition
+        lgBlend.Colors = colBlend
+        lgBlend.Positions = colPosition
 
-        lgBrush.InterpolationColors = lgBend
+        lgBrush.InterpolationColors = lgBlend
 
         gView.FillRectangle(lgBrush, r)
         lgBrush.Dispose()
@@ -377,13 +377,13 @@ Friend Class ColorBlender : Inherits UserControl
     ''' stop was chosen.
     ''' </summary>
     Public Sub SetColor(ByVal clr As Object)
-        If F Is Nothing Then Exit Sub
+        If picker Is Nothing Then Exit Sub
         If lblCol.Tag > -1 Then
             lblCol.BackColor = clr
             colBlend(Convert.ToInt32(lblCol.Tag)) = clr
             CreateSelectors()
         End If
-        F.Hide()
+        picker.Hide()
     End Sub
 
     ''' <summary>
