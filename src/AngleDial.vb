@@ -66,9 +66,8 @@ Class AngleDial
         g.DrawArc(p, x, y, iSize, iSize, 0, 360)
 
         Dim transform As New Drawing2D.Matrix()
-        transform.Translate(30, 30)
-        Dim pb1 = New PointF(x, y)
-        transform.RotateAt(Me.intAngle, pb1)
+        transform.Translate(RADIUS, RADIUS)
+        transform.RotateAt(Me.intAngle, New PointF(x, y))
         g.Transform = transform
         g.FillEllipse(pb, Convert.ToInt32(iSize / 2), y, 5, 5)
 
@@ -86,8 +85,8 @@ Class AngleDial
         If bDown Then
             Dim myX, myY, myRad As Double
 
-            myX = Convert.ToDouble(e.X)
-            myY = Convert.ToDouble(e.Y)
+            myX = e.X
+            myY = e.Y
             myX -= (Me.pnlDial.Width / 2)
             myY -= (Me.pnlDial.Height / 2)
             myRad = Math.Atan2(myY, myX)

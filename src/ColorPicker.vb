@@ -145,10 +145,10 @@ Friend Class ColorPicker
         pnlMain.BackColor = mainClr
         ' Each assignment raises TextChanged and so UpdateColor, and the preview shows mixed
         ' colors until all four are set.
-        txtR.Text = Convert.ToString(Convert.ToInt32("0" & mainClr.R))
-        txtG.Text = Convert.ToString(Convert.ToInt32("0" & mainClr.G))
-        txtB.Text = Convert.ToString(Convert.ToInt32("0" & mainClr.B))
-        txtA.Text = Convert.ToString(Convert.ToInt32("0" & mainClr.A))
+        txtR.Text = Convert.ToString(mainClr.R)
+        txtG.Text = Convert.ToString(mainClr.G)
+        txtB.Text = Convert.ToString(mainClr.B)
+        txtA.Text = Convert.ToString(mainClr.A)
 
         rtnClr = mainClr
         ' par must be a ColorBlender, and OK and Cancel report through it, so Setup has to run

@@ -85,9 +85,7 @@ Friend Class CornerEditor
      Handles MyBase.Paint
         ' Left equals Top here, and DrawBorderRounded relies on that because it uses r.Left for
         ' the top edge too.
-        Dim rectangle1 As New Rectangle(20, 20, 70, 70)
-
-        DrawBorderRounded(e.Graphics, rectangle1)
+        DrawBorderRounded(e.Graphics, New Rectangle(20, 20, 70, 70))
     End Sub
 
     Private Sub DrawBorderRounded( _
