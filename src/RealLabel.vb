@@ -329,23 +329,16 @@ Public Class RealLabel
         lgbGlass.Dispose() : grPath.Dispose()
     End Sub
 
-    Private Function GetImageCodec(ByVal encDescription As ImageFormat) As ImageCodecInfo
-        Dim info As ImageCodecInfo
-        Dim retVal As ImageCodecInfo = Nothing
-        Dim infoDesc As String
-
-        For Each info In ImageCodecInfo.GetImageEncoders
-            infoDesc = info.FormatDescription
+    Private Function GetImageCodec(ByVal imgFormat As ImageFormat) As ImageCodecInfo
+        For Each info As ImageCodecInfo In ImageCodecInfo.GetImageEncoders
             ' Compares the codec description, such as JPEG, with the format name, such as Jpeg,
             ' ignoring case.
-            If infoDesc.ToUpper() = encDescription.ToString.ToUpper() Then
-                'Found
+            If info.FormatDescription.ToUpper() = imgFormat.ToString.ToUpper() Then
                 Return info
             End If
         Next
 
-        'Nope
-        Return retVal
+        Return Nothing
     End Function
 
     ''' <summary>
@@ -528,7 +521,7 @@ Public Class RealLabel
         InvalidateEx()
     End Sub
     Private Sub RenderLabel()
-        Dim bigSz As New SizeF
+        Dim textSz As SizeF
 
         'Set the text quality
         g.TextRenderingHint = txtQuality
@@ -536,13 +529,13 @@ Public Class RealLabel
         'Determine the size of the string
         strSize = g.MeasureString(sText, txtFont)
 
-        bigSz = strSize
+        textSz = strSize
 
         ' The image sits to the left of the text, so its width is added and the taller of the two
-        ' sets the height. bigSz keeps the text-only size for centring.
+        ' sets the height. textSz keeps the text-only size for centring.
         If Not img Is Nothing And imgShow = True Then
             strSize.Width += img.Width
-            If img.Height > bigSz.Height Then strSize.Height = img.Height
+            If img.Height > textSz.Height Then strSize.Height = img.Height
         End If
 
 
@@ -569,7 +562,7 @@ Public Class RealLabel
         shiftH = shiftH - halfW + halfH
 
 
-        'If next two lines not added, the text text will be off if the label has a border
+        'If next two lines not added, the text will be off if the label has a border
         If Me.Border <> BorderType.None Then
             shiftH += BorderWidth
             shiftV += BorderWidth
@@ -633,7 +626,7 @@ Public Class RealLabel
                         'won't be cut off. The shift depends on the border width. The higher
                         'the bdrWidth, the greater the shift.
                         alignX = Me.Width - txtRect.Width - (Me.bdrWidth * 2)
-                        'Shifting one pixel more to the right and down imporves the alignment of the text
+                        'Shifting one pixel more to the right and down improves the alignment of the text
                         alignY = bdrWidth / 4
                     End If
                 Case Else
@@ -665,9 +658,9 @@ Public Class RealLabel
             imgX = shiftH
             imgY = shiftV
             txtX = shiftH + img.Width
-            ' The text is centred on the image using bigSz, the text-only height. Example: a 32
+            ' The text is centred on the image using textSz, the text-only height. Example: a 32
             ' pixel image and 20 pixel text put the text 6 pixels below the image top.
-            txtY = shiftV + (img.Height / 2) - bigSz.Height / 2
+            txtY = shiftV + (img.Height / 2) - textSz.Height / 2
         Else
             txtX = shiftH
             txtY = shiftV
@@ -972,8 +965,7 @@ Public Class RealLabel
         Set(ByVal Value As String)
             ' Same format as GradPos, and the count must equal GlassGradColors. This setter does
             ' not re-render.
-            Dim sVal As String = Value
-            Dim sPos As String() = sVal.Split(CChar(","))
+            Dim sPos As String() = Value.Split(","c)
 
             ReDim glassPos(sPos.Length - 1)
             For i As Integer = 0 To sPos.Length - 1
@@ -1030,8 +1022,7 @@ Public Class RealLabel
             ' A comma separated list such as "0,0.5,1". Its count must equal GradColors or the
             ' background gradient is skipped. This setter does not re-render, so the change shows
             ' on the next paint.
-            Dim sVal As String = Value
-            Dim sPos As String() = sVal.Split(CChar(","))
+            Dim sPos As String() = Value.Split(","c)
 
             ReDim grPos(sPos.Length - 1)
             For i As Integer = 0 To sPos.Length - 1
@@ -1233,8 +1224,7 @@ Public Class RealLabel
         Set(ByVal Value As String)
             ' Same format as GradPos, and the count must equal TextGradColors. This setter does
             ' not re-render.
-            Dim sVal As String = Value
-            Dim sPos As String() = sVal.Split(CChar(","))
+            Dim sPos As String() = Value.Split(","c)
 
             ReDim txtgrPos(sPos.Length - 1)
             For i As Integer = 0 To sPos.Length - 1
