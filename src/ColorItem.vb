@@ -32,13 +32,7 @@ Friend Class ColorItem : Inherits UserControl
         End Set
     End Property
 
-    Private Sub lblClr_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles lblClr.Click
-        For Each itm As ColorItem In Parent.Controls : itm.Selected = False : Next
-        Selected = True
-        parPicker.SelectedSysColor(SysColor)
-    End Sub
-
-    Private Sub lblName_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles lblName.Click
+    Private Sub lblClr_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles lblClr.Click, lblName.Click
         For Each itm As ColorItem In Parent.Controls : itm.Selected = False : Next
         Selected = True
         parPicker.SelectedSysColor(SysColor)
